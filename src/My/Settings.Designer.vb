@@ -42,6 +42,15 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://open.ge.tt/1/")> _
+        Public ReadOnly Property APIUrl() As String
+            Get
+                Return CType(Me("APIUrl"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
