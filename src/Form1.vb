@@ -30,7 +30,8 @@ Public Class Form1
                     End If
                 End If
             End If
-        Catch ex As System.UnauthorizedAccessException
+        Catch ex As Exception When TypeOf ex Is System.UnauthorizedAccessException OrElse TypeOf ex Is System.Security.SecurityException
+            ' Windows denies a registry write with the first, Mono with the second.
             MessageBox.Show("Redemarrer l'application en administrateur.", "Ge.tt Quick Uploader")
             Application.Exit()
         Catch ex As Exception
