@@ -21,7 +21,8 @@ Public Class WindowsContextMenuTests
                 Assert.Equal(16, icon.Width)
             End Using
         Finally
-            WindowsContextMenu.Unregister("*", "Upload sur Ge.tt")
+            ' Unregister shows a message box when the key is missing, which would hold the run.
+            If WindowsContextMenu.IsItemRegistered("*", "Upload sur Ge.tt") Then WindowsContextMenu.Unregister("*", "Upload sur Ge.tt")
             IO.File.Delete(WindowsContextMenu.IconPath)
         End Try
     End Sub
