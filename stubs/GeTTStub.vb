@@ -32,7 +32,8 @@ Public Module GeTTStub
 
     Private Sub Answer(ByVal context As System.Net.HttpListenerContext)
         Dim request = context.Request
-        Dim parts = request.Url.AbsolutePath.Trim("/"c).Split("/"c)
+        Dim path = request.Url.AbsolutePath.Trim("/"c)
+        Dim parts = path.Split("/"c)
         Dim body As Byte()
         Using buffer As New IO.MemoryStream
             request.InputStream.CopyTo(buffer)
@@ -41,7 +42,7 @@ Public Module GeTTStub
         Dim reply As Byte() = Nothing
         SyncLock Files
             Count += 1
-            If request.HttpMethod = "POST" AndAlso request.Url.AbsolutePath = "/shares/create" Then
+            If request.HttpMethod = "POST" AndAlso path = "shares/create" Then
                 Dim share = "s" + Count.ToString
                 reply = Text.Encoding.UTF8.GetBytes(JSON.Serialize(New Dictionary(Of String, Object) From {{"sharename", share}, {"created", Count}, {"readystate", "remote"}, {"getturl", Root + share}}))
             ElseIf request.HttpMethod = "POST" AndAlso parts.Length = 3 AndAlso parts(0) = "files" AndAlso parts(2) = "create" Then
@@ -51,11 +52,11 @@ Public Module GeTTStub
                 reply = Text.Encoding.UTF8.GetBytes(JSON.Serialize(New Dictionary(Of String, Object) From {
                     {"sharename", parts(1)}, {"fileid", Count.ToString}, {"filename", asked("filename")}, {"readystate", "remote"}, {"getturl", Root + id},
                     {"upload", New Dictionary(Of String, Object) From {{"posturl", Root + "upload/" + id}, {"puturl", Root + "upload/" + id}}}}))
-            ElseIf request.HttpMethod = "POST" AndAlso parts(0) = "upload" AndAlso Files.ContainsKey(String.Join("/", parts, 1, parts.Length - 1)) Then
-                Files(String.Join("/", parts, 1, parts.Length - 1)) = ReadMultipart(request.ContentType, body)
+            ElseIf request.HttpMethod = "POST" AndAlso path.StartsWith("upload/") AndAlso Files.ContainsKey(path.Substring(7)) Then
+                Files(path.Substring(7)) = ReadMultipart(request.ContentType, body)
                 reply = Text.Encoding.UTF8.GetBytes("computed")
-            ElseIf request.HttpMethod = "GET" AndAlso Files.ContainsKey(request.Url.AbsolutePath.Trim("/"c)) AndAlso Files(request.Url.AbsolutePath.Trim("/"c)).Value IsNot Nothing Then
-                Dim file = Files(request.Url.AbsolutePath.Trim("/"c))
+            ElseIf request.HttpMethod = "GET" AndAlso Files.ContainsKey(path) AndAlso Files(path).Value IsNot Nothing Then
+                Dim file = Files(path)
                 context.Response.AddHeader("Content-Disposition", String.Format("attachment; filename=""{0}""", file.Key))
                 reply = file.Value
             End If
