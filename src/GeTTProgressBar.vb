@@ -61,15 +61,21 @@ Public Class GeTTProgressBar
         ' With Maximum 0 the result is NaN and neither branch runs, so only the border is drawn.
         Dim P As Double = (_Val / _Max) * (Width - 2)
         If P = 0 Then
-            G.FillRectangle(New SolidBrush(Color.FromArgb(250, 230, 230, 230)), New Rectangle(0, 0, Width - 1, Height - 1))
-            G.DrawString("0 %", New Font("Segoe UI Light", 9), Brushes.Red, New Rectangle(0, 0, Width - 1, Height - 1), New StringFormat() With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center})
+            Using B As New SolidBrush(Color.FromArgb(250, 230, 230, 230)), F As New Font("Segoe UI Light", 9), SF As New StringFormat() With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
+                G.FillRectangle(B, New Rectangle(0, 0, Width - 1, Height - 1))
+                G.DrawString("0 %", F, Brushes.Red, New Rectangle(0, 0, Width - 1, Height - 1), SF)
+            End Using
 
         ElseIf P > 0 Then
-            G.FillRectangle(New SolidBrush(_ProgressColor), New Rectangle(1, 1, CInt(P), Height - 2))
-            G.DrawString(String.Format("{0} %", CStr(_Val)), New Font("Segoe UI Light", 9), Brushes.Red, New Rectangle(0, 0, Width - 1, Height - 1), New StringFormat() With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center})
+            Using B As New SolidBrush(_ProgressColor), F As New Font("Segoe UI Light", 9), SF As New StringFormat() With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
+                G.FillRectangle(B, New Rectangle(1, 1, CInt(P), Height - 2))
+                G.DrawString(String.Format("{0} %", CStr(_Val)), F, Brushes.Red, New Rectangle(0, 0, Width - 1, Height - 1), SF)
+            End Using
         End If
         ' Drawn last so the border stays on top of the fill.
-        G.DrawRectangle(New Pen(_BorderColor), New Rectangle(0, 0, Width - 1, Height - 1))
+        Using Pn As New Pen(_BorderColor)
+            G.DrawRectangle(Pn, New Rectangle(0, 0, Width - 1, Height - 1))
+        End Using
         MyBase.OnPaint(e)
     End Sub
 
