@@ -45,8 +45,8 @@ Public Class Form1
         Label1.Text = String.Format("Statut: {0}", message)
     End Sub
 
-    Private Sub GeTT_UploadFailed(ByVal Exception As String) Handles GeTT.UploadFailed
-        Label1.Text = String.Format("Erreur: {0}", Exception)
+    Private Sub GeTT_UploadFailed(ByVal ErrorMessage As String) Handles GeTT.UploadFailed
+        Label1.Text = String.Format("Erreur: {0}", ErrorMessage)
     End Sub
 
     Private Sub GeTT_UploadCompleted(ByVal URL As String) Handles GeTT.UploadCompleted
@@ -56,11 +56,11 @@ Public Class Form1
         MessageBox.Show("Upload terminé. Récupération du lien et copie dans le presse papier.", "Ge.tt Quick Uploader")
     End Sub
 
-    Private Sub GeTT_UploadProgressChanged(ByVal TimeRemaining As String, ByVal DownloadSpeed As String, ByVal Progress As Integer) Handles GeTT.UploadProgressChanged
+    Private Sub GeTT_UploadProgressChanged(ByVal TimeRemaining As String, ByVal UploadSpeed As String, ByVal Progress As Integer) Handles GeTT.UploadProgressChanged
         ' The bar ignores values above its Maximum of 100.
         GeTTProgressBar1.Value = Progress
         Label2.Text = TimeRemaining
-        Label3.Text = DownloadSpeed
+        Label3.Text = UploadSpeed
     End Sub
 
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked

@@ -5,9 +5,9 @@
 Public Class GeTT
 
     Public Event Notify(ByVal message As String)
-    Public Event UploadFailed(ByVal Exception As String)
+    Public Event UploadFailed(ByVal ErrorMessage As String)
     Public Event UploadCompleted(ByVal URL As String)
-    Public Event UploadProgressChanged(ByVal TimeRemaining As String, ByVal DownloadSpeed As String, ByVal Progress As Integer)
+    Public Event UploadProgressChanged(ByVal TimeRemaining As String, ByVal UploadSpeed As String, ByVal Progress As Integer)
 
     Private WithEvents Client As New System.Net.WebClient With {.Encoding = System.Text.Encoding.UTF8}
     Private ReadOnly JSON As New System.Web.Script.Serialization.JavaScriptSerializer
