@@ -69,7 +69,7 @@ Public Class GeTTProgressBar
         ElseIf P > 0 Then
             Using B As New SolidBrush(_ProgressColor), F As New Font("Segoe UI Light", 9), SF As New StringFormat() With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
                 G.FillRectangle(B, New Rectangle(1, 1, CInt(P), Height - 2))
-                G.DrawString(String.Format("{0} %", CStr(_Val)), F, Brushes.Red, New Rectangle(0, 0, Width - 1, Height - 1), SF)
+                G.DrawString(String.Format("{0} %", _Val), F, Brushes.Red, New Rectangle(0, 0, Width - 1, Height - 1), SF)
             End Using
         End If
         ' Drawn last so the border stays on top of the fill.
